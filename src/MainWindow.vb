@@ -37,6 +37,14 @@ Class MainWindow
         End Try
     End Sub
 
+    Private Sub mnuExit_Click(sender As Object, e As RoutedEventArgs) Handles mnuExit.Click
+        Try
+            Me.Close()
+        Catch ex As Exception
+            clsError.ShowError(ex)
+        End Try
+    End Sub
+
     Private Sub mnuAbout_Click(sender As Object, e As RoutedEventArgs) Handles mnuAbout.Click
         Dim win As New winAbout
         win.ShowDialog()
