@@ -49,8 +49,9 @@ Public Class ucProfileDisplay
     Friend Sub Compare()
         ' Compare profiles one and two.
         Try
-            ' Clear display.
+            ' Clear display, and release the wraps of the last comparison from HandleResize.
             spMain.Children.Clear()
+            HandleResizeEvent = Nothing
 
             For i = eSections.Title To eSections.Notes
                 ' Every Add helper writes into m_sd, so each section's fresh display must be set

@@ -89,12 +89,12 @@ Public Class ucStartFrame
 
     Private Sub btnFile1_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btnFile1.Click
         Try
-            ' Keeps the other picker from switching m_ListLoading to the other list while this
-            ' load runs; DataLoaded re-enables it.
-            btnFile2.IsEnabled = False
             txtFile1.Text = GetFile()
             ' An empty path means the dialog was cancelled or failed, and nothing is loaded.
             If txtFile1.Text <> String.Empty Then
+                ' Keeps the other picker from switching m_ListLoading to the other list while this
+                ' load runs; DataLoaded re-enables it.
+                btnFile2.IsEnabled = False
                 g_Dict1 = New Dictionary(Of String, ProfilerData.clsProfile)
                 m_ListLoading = 1
                 LoadData(txtFile1.Text)
@@ -107,9 +107,9 @@ Public Class ucStartFrame
 
     Private Sub btnFile2_Click(sender As Object, e As Windows.RoutedEventArgs) Handles btnFile2.Click
         Try
-            btnFile1.IsEnabled = False
             txtFile2.Text = GetFile()
             If txtFile2.Text <> String.Empty Then
+                btnFile1.IsEnabled = False
                 g_Dict2 = New Dictionary(Of String, ProfilerData.clsProfile)
                 m_ListLoading = 2
                 LoadData(txtFile2.Text)

@@ -61,11 +61,12 @@ Partial Public Class winError
             ' Create new message
             Dim to_address As String = "support@mail.example"
             Dim subject As String = String.Format("Error in {0}", txtProgram.Text)
-            ' %0D%0A is the URL-encoded CR LF, which a mailto body needs for line breaks.
+            ' %0D%0A is the URL-encoded CR LF, which a mailto body needs for line breaks. The error
+            ' text breaks lines with LF alone, and is encoded so that &, # and % stay in the body.
             Dim body As String = String.Format( _
                 "{0} ver. {1}%0D%0ATime: {2}%0D%0AOS: {3}%0D%0A%0D%0A{4}", _
                 txtProgram.Text, txtVersion.Text, txtTime.Text, txtOS.Text, _
-                txtError.Text.Replace(Microsoft.VisualBasic.vbCrLf, "%0D%0A"))
+                Uri.EscapeDataString(txtError.Text.Replace(Microsoft.VisualBasic.vbLf, Microsoft.VisualBasic.vbCrLf)))
             Diagnostics.Process.Start( _
                 String.Format("mailto:{0}?subject={1}&body={2}", to_address, subject, body))
         Catch ex As Exception
