@@ -105,8 +105,8 @@ Public Class ucProfileDisplay
                 For rgt As Integer = 0 To sd.lstRight.Items.Count - 1
                     ' Items are read late bound, so every list item must expose text and
                     ' SetBackground.
-                    Dim lftName As String = sd.lstLeft.Items(lft).text
-                    Dim rgtName As String = sd.lstRight.Items(rgt).text
+                    Dim lftName As String = sd.lstLeft.Items(lft).Text
+                    Dim rgtName As String = sd.lstRight.Items(rgt).Text
                     If lftName = rgtName Then
 
                         ' Unmark an item whose match sits at another position.
@@ -131,8 +131,8 @@ Public Class ucProfileDisplay
             For rgt As Integer = 0 To sd.lstRight.Items.Count - 1
                 rightMatchFound = False
                 For lft As Integer = 0 To sd.lstLeft.Items.Count - 1
-                    Dim lftName As String = sd.lstLeft.Items(lft).text
-                    Dim rgtName As String = sd.lstRight.Items(rgt).text
+                    Dim lftName As String = sd.lstLeft.Items(lft).Text
+                    Dim rgtName As String = sd.lstRight.Items(rgt).Text
                     If lftName = rgtName Then
 
                         ' Unmark an item whose match sits at another position.

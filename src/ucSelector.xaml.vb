@@ -93,14 +93,14 @@ Public Class ucSelector
 
                     If d.Title.ToLower.Contains(lowerTitle) Then
 
-                        Dim local As clsProfile
+                        Dim profile As clsProfile
                         ' Each listed ID must be a key in the matching dictionary. MediaTypes
                         ' needs at least one entry.
-                        local = m_dict(d.ID)
+                        profile = m_dict(d.ID)
 
                         ' Title "Alien", year 1979, first media "DVD", number 12 gives "Alien
                         ' (1979) DVD #12".
-                        Dim Name As String = String.Format("{0} ({1}) {2} #{3}", local.Title, local.ProductionYear, local.MediaTypes(0), local.CollectionNumber)
+                        Dim Name As String = String.Format("{0} ({1}) {2} #{3}", profile.Title, profile.ProductionYear, profile.MediaTypes(0), profile.CollectionNumber)
 
                         Dim txt As New TextBlock
                         txt.Text = Name

@@ -23,14 +23,14 @@ Public Class ucStartFrame
                 ' object.
                 g_objData1 = New ProfilerData.ProData
                 AddHandler g_objData1.ProgressChanged, AddressOf objData_ProgressChanged
-                AddHandler g_objData1.RunWorkerCompleted, AddressOf objData_RunWorkedCompleted
+                AddHandler g_objData1.RunWorkerCompleted, AddressOf objData_RunWorkerCompleted
                 txtShowProcessing.Text = "Loading the xml file"
                 pbarLoad.Value = 0
                 g_objData1.Load(FileName, "")
             Else
                 g_objData2 = New ProfilerData.ProData
                 AddHandler g_objData2.ProgressChanged, AddressOf objData_ProgressChanged
-                AddHandler g_objData2.RunWorkerCompleted, AddressOf objData_RunWorkedCompleted
+                AddHandler g_objData2.RunWorkerCompleted, AddressOf objData_RunWorkerCompleted
                 txtShowProcessing.Text = "Loading the xml file"
                 pbarLoad.Value = 0
                 g_objData2.Load(FileName, "")
@@ -50,7 +50,7 @@ Public Class ucStartFrame
         End Try
     End Sub
 
-    Private Sub objData_RunWorkedCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
+    Private Sub objData_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
         Try
             ' Relies on m_ListLoading still naming the list this load was started for.
             If m_ListLoading = 1 Then
@@ -60,14 +60,14 @@ Public Class ucStartFrame
                 pbarLoad.Value = 100
                 ' Detached so the finished loader no longer calls into this control.
                 RemoveHandler g_objData1.ProgressChanged, AddressOf objData_ProgressChanged
-                RemoveHandler g_objData1.RunWorkerCompleted, AddressOf objData_RunWorkedCompleted
+                RemoveHandler g_objData1.RunWorkerCompleted, AddressOf objData_RunWorkerCompleted
             Else
                 g_Dict2 = g_objData2.ProfilerDictionary
                 g_List2 = g_objData2.TitleList
                 txtShowProcessing.Text = String.Format("{0} profiles loaded.", g_Dict2.Count)
                 pbarLoad.Value = 100
                 RemoveHandler g_objData2.ProgressChanged, AddressOf objData_ProgressChanged
-                RemoveHandler g_objData2.RunWorkerCompleted, AddressOf objData_RunWorkedCompleted
+                RemoveHandler g_objData2.RunWorkerCompleted, AddressOf objData_RunWorkerCompleted
             End If
             DataLoaded()
         Catch ex As Exception
