@@ -851,8 +851,7 @@ Public Class ucProfileDisplay
             ' Add section header to screen.
             Dim brdr As New Border
             brdr.Background = Brushes.Blue
-            ' 1000 / 10 is floating-point division, so the header is 100 units wide.
-            brdr.Width = 1000 / 10
+            brdr.Width = 100
 
             Dim txt As New TextBlock
             txt.Foreground = Brushes.White

@@ -17,8 +17,7 @@ Public Class ucTextWrap
             ' Half of what remains of the main window after the offset. For example, at width 1000
             ' the result is (1000 - 180) / 2 = 410, and at 1001 it is 410.5, which CInt rounds to
             ' even, giving 410.
-            Dim w As Integer = CInt((My.Application.MainWindow.ActualWidth - WidthOffset) / 2)
-            Width = w
+            Width = CInt((My.Application.MainWindow.ActualWidth - WidthOffset) / 2)
 
         Catch ex As Exception
             clsError.ShowError(ex)

@@ -24,13 +24,13 @@ Partial Public Class winError
     End Sub
 
     Private Sub winError_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles MyBase.Loaded
-        Dim ass As Microsoft.VisualBasic.ApplicationServices.AssemblyInfo = _
+        Dim info As Microsoft.VisualBasic.ApplicationServices.AssemblyInfo = _
             My.Application.Info
-        txtProgram.Text = ass.ProductName
+        txtProgram.Text = info.ProductName
         txtVersion.Text = String.Format("{0}.{1}.{2}", _
-            ass.Version.Major, ass.Version.Minor, _
-            ass.Version.Build)
-        ass = Nothing
+            info.Version.Major, info.Version.Minor, _
+            info.Version.Build)
+        info = Nothing
         txtTime.Text = Now.ToShortDateString & " " & Now.ToLongTimeString
         txtOS.Text = My.Computer.Info.OSFullName
         txtError.Text = FilterErrorText(m_Ex.ToString())
@@ -39,7 +39,7 @@ Partial Public Class winError
     Private Function FilterErrorText(ErrorText As String) As String
         ' Splitting on CR alone leaves each LF at the start of the next piece, so kept lines still
         ' break apart when appended.
-        Dim Lines() As String = ErrorText.Split((Microsoft.VisualBasic.vbCr))
+        Dim Lines() As String = ErrorText.Split(Microsoft.VisualBasic.vbCr)
         Dim sb As New System.Text.StringBuilder
 
         ' The first line holds the exception type and message; it is kept even without a source
